@@ -39,8 +39,8 @@ Partial Public Class error_generalerror
                     End If
                 End If
 
-                Session.Remove("ErrorCode")
-                Session.Remove("stacktrace")
+                Application.Remove("ErrorCode")
+                Application.Remove("stacktrace")
                 Server.ClearError()
 
             End If
