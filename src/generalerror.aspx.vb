@@ -15,8 +15,10 @@ Partial Public Class error_generalerror
             If Not (Application("ErrorCode") Is Nothing) Then
 
                 ' Response.Redirect ends the request here, so a missing SQL client driver is
-                ' neither logged nor cleared.
+                ' cleared first and not logged.
                 If Application("ErrorCode").ToString.Contains("SQLNCLI11") Then
+                    Application.Remove("ErrorCode")
+                    Application.Remove("stacktrace")
                     Response.Redirect("/help/sqlclient.aspx")
                 End If
 
@@ -35,6 +37,8 @@ Partial Public Class error_generalerror
                     ' In VB, a missing session key compares equal to "", so an absent UserID or
                     ' PaneWidth counts as empty.
                     If Session("UserID") = "" Or Session("PaneWidth") = "" Then
+                        Application.Remove("ErrorCode")
+                        Application.Remove("stacktrace")
                         Response.Redirect("/sessionendprep.aspx")
                     End If
                 End If

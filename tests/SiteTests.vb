@@ -76,6 +76,11 @@ Public Class SiteTests
         Dim details As String = "The file '/no-such-page.aspx' does not exist., StackTrace =   at System.Web."
         Assert.Contains("Error Code = " & details, Assert.Single(NewEventLogEntries()))
         Assert.Contains(vbTab & "Error" & vbTab & "General Error" & vbTab & details, Assert.Single(NewDebugInfoEntries()))
+        ' The error is cleared before the redirect: the page opened again stays and logs nothing.
+        MarkLogs()
+        Assert.Equal(HttpStatusCode.OK, Visit(ErrorPage).StatusCode)
+        Assert.Empty(NewEventLogEntries())
+        Assert.Empty(NewDebugInfoEntries())
     End Sub
 
     <Fact>
@@ -85,6 +90,8 @@ Public Class SiteTests
         AssertRedirect(Visit(ErrorPage), "/help/sqlclient.aspx")
         Assert.Empty(NewEventLogEntries())
         Assert.Empty(NewDebugInfoEntries())
+        ' It is cleared too, so the page opened again stays.
+        Assert.Equal(HttpStatusCode.OK, Visit(ErrorPage).StatusCode)
     End Sub
 
     <Fact>
