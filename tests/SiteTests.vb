@@ -41,6 +41,14 @@ Public Class SiteTests
         Return Regex.Split(text, "(?m)^(?=\d{4}-\d\d-\d\d \d\d:\d\d:\d\d\t)").Where(Function(s) s <> "").ToArray()
     End Function
 
+    ''' <summary>The recorded error is cleared: the page opened again stays and logs nothing.</summary>
+    Private Sub AssertErrorIsCleared()
+        MarkLogs()
+        Assert.Equal(HttpStatusCode.OK, Visit(ErrorPage).StatusCode)
+        Assert.Empty(NewEventLogEntries())
+        Assert.Empty(NewDebugInfoEntries())
+    End Sub
+
     Private Shared Sub AssertRedirect(ByVal response As HttpResponseMessage, ByVal url As String)
         Assert.Equal(HttpStatusCode.Found, response.StatusCode)
         Assert.Equal(url, response.Headers.Location.OriginalString)
@@ -76,11 +84,7 @@ Public Class SiteTests
         Dim details As String = "The file '/no-such-page.aspx' does not exist., StackTrace =   at System.Web."
         Assert.Contains("Error Code = " & details, Assert.Single(NewEventLogEntries()))
         Assert.Contains(vbTab & "Error" & vbTab & "General Error" & vbTab & details, Assert.Single(NewDebugInfoEntries()))
-        ' The error is cleared before the redirect: the page opened again stays and logs nothing.
-        MarkLogs()
-        Assert.Equal(HttpStatusCode.OK, Visit(ErrorPage).StatusCode)
-        Assert.Empty(NewEventLogEntries())
-        Assert.Empty(NewDebugInfoEntries())
+        AssertErrorIsCleared()
     End Sub
 
     <Fact>
@@ -90,8 +94,7 @@ Public Class SiteTests
         AssertRedirect(Visit(ErrorPage), "/help/sqlclient.aspx")
         Assert.Empty(NewEventLogEntries())
         Assert.Empty(NewDebugInfoEntries())
-        ' It is cleared too, so the page opened again stays.
-        Assert.Equal(HttpStatusCode.OK, Visit(ErrorPage).StatusCode)
+        AssertErrorIsCleared()
     End Sub
 
     <Fact>
@@ -101,11 +104,7 @@ Public Class SiteTests
         Assert.Equal(HttpStatusCode.OK, Visit(ErrorPage).StatusCode)
         Assert.Single(NewEventLogEntries())
         Assert.Single(NewDebugInfoEntries())
-        ' The error is cleared: the page opened again, with no error recorded, logs nothing.
-        MarkLogs()
-        Assert.Equal(HttpStatusCode.OK, Visit(ErrorPage).StatusCode)
-        Assert.Empty(NewEventLogEntries())
-        Assert.Empty(NewDebugInfoEntries())
+        AssertErrorIsCleared()
     End Sub
 
     <Fact>
