@@ -24,11 +24,7 @@ Namespace ASP
             Me.AppRelativeVirtualPath = "~/error/generalerror.aspx"
             If Not __initialized Then
                 __stringResource = Me.ReadStringResource()
-                ' New String(1) has two elements, at indices 0 and 1.
-                Dim dependencies As String() = New String(1) {}
-                dependencies(0) = "~/error/generalerror.aspx"
-                dependencies(1) = "~/error/generalerror.aspx.vb"
-                __fileDependencies = Me.GetWrappedFileDependencies(dependencies)
+                __fileDependencies = Me.GetWrappedFileDependencies({"~/error/generalerror.aspx", "~/error/generalerror.aspx.vb"})
                 __initialized = True
             End If
         End Sub
