@@ -80,8 +80,6 @@ Namespace ASP
             parser.AddParsedSubObject(title)
             literal = __BuildControllitHead()
             parser.AddParsedSubObject(literal)
-            ' This reads the string resource from offset 0 for 1019 characters. The next slice
-            ' starts at 1019.
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 1019, True))
             Return head
         End Function
@@ -116,7 +114,6 @@ Namespace ASP
             RadCodeBlock1 = codeBlock
             codeBlock.ID = "RadCodeBlock1"
             Dim parser As IParserAccessor = codeBlock
-            ' This slice starts at 1019 and runs 1206 characters, ending at 2225 (1019 + 1206).
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(1019, 1206, True))
             Return codeBlock
         End Function
@@ -151,8 +148,6 @@ Namespace ASP
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    <div id=""innerPageContainer"" class=""innerPageContainer"" style=""overflow: visible;"">" & vbCrLf & "        <div id=""paddingContainer"" class=""paddingContainer"">" & vbCrLf & "         <div class=""title"">"))
             img = __BuildControlImage2()
             parser.AddParsedSubObject(img)
-            ' This slice picks up at 2225, where the RadCodeBlock slice ends, and runs 264
-            ' characters.
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(2225, 264, True))
             div = __BuildControlNormalErrorMessage()
             parser.AddParsedSubObject(div)
